@@ -41,7 +41,6 @@ Partial Class Form1
         ' OpenFileDialog1
         ' 
         OpenFileDialog1.FileName = "OpenFileDialog1"
-        OpenFileDialog1.ShowHiddenFiles = True
         ' 
         ' MenuStrip1
         ' 

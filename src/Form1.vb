@@ -52,7 +52,7 @@ Public Class Form1
                     sections(sectionName) = New Dictionary(Of String, String)
                 ElseIf sectionName <> "" Then
                     ' Add data to the current section
-                    Dim keyValue As String() = line.Split("=", StringSplitOptions.None)
+                    Dim keyValue As String() = line.Split("="c)
                     ' Only lines with exactly one "=" are kept. Blank lines, comments and "a = b =
                     ' c" split into other counts and are dropped, so saving leaves them out.
                     If keyValue.Length = 2 Then
