@@ -147,6 +147,8 @@ Public Class Form1
                     textBox.Width = textBoxWidth
                     textBox.Height = textBoxHeight
                     scrollablePanel.Controls.Add(textBox)
+                    ' A key cannot hold "=", so the last "=" parts the section name from the key.
+                    textboxes(sectionName & "=" & keyName) = textBox
 
                     ' Update maxTextBoxRight with the right edge of the textbox
                     maxTextBoxRight = Math.Max(maxTextBoxRight, textBox.Right)
@@ -199,8 +201,8 @@ Public Class Form1
 
 
     ''' <summary>
-    ''' The file is overwritten from the parsed sections. Each section gets the separator line and a
-    ''' header, so a reload finds it again. Entries are written as "key = value", which parsing
+    ''' The file is overwritten with the values in the text boxes, in the order of the parsed
+    ''' sections. Each section gets the separator line and a header, so a reload finds it again. Entries are written as "key = value", which parsing
     ''' trims back.
     ''' </summary>
     Private Sub SaveDataToFile(filePath As String)
@@ -217,7 +219,7 @@ Public Class Form1
 
                     ' Write key-value pairs
                     For Each keyName As String In sectionData.Keys
-                        Dim value As String = sectionData(keyName)
+                        Dim value As String = GetSectionTextBoxValue(sectionName & "=" & keyName)
                         ' Write key-value pair to the file
                         writer.WriteLine(String.Format("{0} = {1}", keyName, value))
                     Next

@@ -51,4 +51,28 @@ Public Class FormTests
             Assert.StartsWith("Error: ", Assert.Single(texts))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SaveWritesTheEditedValuesOfEachSection()
+        Dim path = IO.Path.GetTempFileName()
+        File.WriteAllText(path, TwoSections)
+        Using form As New Form1()
+            CallPrivate(form, "LoadDataFromFile", path)
+            GetType(Form1).GetField("filePath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, path)
+            Dim boxes = form.Controls.OfType(Of Panel)().Single().Controls.OfType(Of TextBox)().ToList()
+            boxes.Single(Function(b) b.Text = "Repel").Text = "Super Repel"
+            boxes.Single(Function(b) b.Text = "Potion").Text = "Hyper Potion"
+            Assert.Equal({"File saved successfully."}, Messages(Sub() CallPrivate(form, "Save_DATA_Click", form, EventArgs.Empty)))
+        End Using
+        Assert.Equal(TwoSections.Replace("= Repel", "= Super Repel").Replace("= Potion", "= Hyper Potion"),
+                     File.ReadAllText(path).Replace(vbCrLf, vbLf))
+    End Sub
+
+    <Fact>
+    Public Sub SaveIsRefusedWhenNoFileIsLoaded()
+        Using form As New Form1()
+            Assert.Equal({"No file has been loaded. Please load a file first."},
+                         Messages(Sub() CallPrivate(form, "Save_DATA_Click", form, EventArgs.Empty)))
+        End Using
+    End Sub
 End Class
