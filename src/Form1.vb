@@ -250,7 +250,6 @@ Public Class Form1
     Private Sub OpenNewFile_Click(sender As Object, e As EventArgs) Handles OpenNewFile.Click
         ' Restart starts a fresh instance, whose Load shows the file dialog again.
         Application.Restart()
-        ShowOpenFileDialog()
     End Sub
 
     Private Sub Save_DATA_Click(sender As Object, e As EventArgs) Handles Save.Click

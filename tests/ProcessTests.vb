@@ -46,4 +46,15 @@ Public Class ProcessTests
             Assert.Equal(0, program.ExitCode)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OpenNewFileEndsThisInstanceAndAsksForAFileInANewOne()
+        Using program = StartAndLoad()
+            ChooseFromFileMenu(0)
+            Assert.True(program.WaitForExit(20000))
+            Assert.Equal(0, program.ExitCode)
+            WaitForWindow("^Select a Text File$")
+            Process.GetProcessById(CInt(Run("pgrep", "-n -f PokemonEditor.exe"))).Kill()
+        End Using
+    End Sub
 End Class
