@@ -202,8 +202,8 @@ Public Class Form1
 
     ''' <summary>
     ''' The file is overwritten with the values in the text boxes, in the order of the parsed
-    ''' sections. Each section gets the separator line and a header, so a reload finds it again. Entries are written as "key = value", which parsing
-    ''' trims back.
+    ''' sections. Each section gets the separator line and a header, so a reload finds it again.
+    ''' Entries are written as "key = value", which parsing trims back.
     ''' </summary>
     Private Sub SaveDataToFile(filePath As String)
         Try
