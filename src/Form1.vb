@@ -52,9 +52,9 @@ Public Class Form1
                     sections(sectionName) = New Dictionary(Of String, String)
                 ElseIf sectionName <> "" Then
                     ' Add data to the current section
-                    Dim keyValue As String() = line.Split("="c)
-                    ' Only lines with exactly one "=" are kept. Blank lines, comments and "a = b =
-                    ' c" split into other counts and are dropped, so saving leaves them out.
+                    Dim keyValue As String() = line.Split(New Char() {"="c}, 2)
+                    ' Only lines with an "=" are kept, split at the first one, so a value may hold
+                    ' "=". Blank lines and comments without one are dropped, so saving leaves them out.
                     If keyValue.Length = 2 Then
                         Dim key As String = keyValue(0).Trim()
                         Dim value As String = keyValue(1).Trim()

@@ -36,11 +36,11 @@ Public Class FormTests
     <Fact>
     Public Sub LoadShowsEachSectionsKeysAndSkipsLinesOutsideSections()
         Dim path = IO.Path.GetTempFileName()
-        File.WriteAllText(path, "text before = any header" & vbLf & "[REPEL]" & vbLf & "Name = Repel" & vbLf & "Bad = a = b" & vbLf &
+        File.WriteAllText(path, "text before = any header" & vbLf & "[REPEL]" & vbLf & "Name = Repel" & vbLf & "Description = a = b" & vbLf &
             "no pair" & vbLf & vbLf & "#-------------------------------" & vbLf & "Skipped = 1" & vbLf & "[POTION]" & vbLf & "Name = Potion")
         Using form As New Form1()
             Assert.Empty(Messages(Sub() CallPrivate(form, "LoadDataFromFile", path)))
-            Assert.Equal({"Label:[REPEL]", "Label:Name", "TextBox:Repel", "Label:[POTION]", "Label:Name", "TextBox:Potion"}, Shown(form))
+            Assert.Equal({"Label:[REPEL]", "Label:Name", "TextBox:Repel", "Label:Description", "TextBox:a = b", "Label:[POTION]", "Label:Name", "TextBox:Potion"}, Shown(form))
         End Using
     End Sub
 
