@@ -34,9 +34,8 @@ Public Class Form1
             ' Read the file line by line
             Dim lines As String() = File.ReadAllLines(filePath)
 
-            ' Initialize variables to store sections and their corresponding data
+            ' Initialize the name of the section being read
             Dim sectionName As String = ""
-            Dim sectionData As New Dictionary(Of String, String)
 
             ' Parse the file into sections and data
             For Each line In lines
