@@ -233,14 +233,14 @@ Public Class Form1
     ''' <summary>
     ''' Returns an empty string when no textbox is registered under the name.
     ''' </summary>
-    Private Function GetSectionTextBoxValue(sectionName As String) As String
+    Private Function GetSectionTextBoxValue(textBoxName As String) As String
         ' Initialize the value
         Dim value As String = ""
 
-        ' Check if the section exists in the dictionary
-        If textboxes.ContainsKey(sectionName) Then
+        ' Check if the textbox exists in the dictionary
+        If textboxes.ContainsKey(textBoxName) Then
             ' Get the text from the corresponding textbox
-            value = textboxes(sectionName).Text.Trim()
+            value = textboxes(textBoxName).Text.Trim()
         End If
 
         Return value
